@@ -216,7 +216,7 @@ Public Class Form1
 
                 ' ExecuteFile and Traverse are the same bit (value 32).
                 If (a.FileSystemRights And FileSystemRights.ExecuteFile) = FileSystemRights.ExecuteFile Then
-                    accessRight = "Trasverse Folder"
+                    accessRight = "Transverse Folder"
                     If accessType = "Allow" And accessRight <> "" Then
                         lstAllowPermissions.Items.Add(accessRight)
                         lstAllowPermissions.SetItemChecked(lstAllowPermissions.Items.Count - 1, True)
@@ -272,6 +272,9 @@ Public Class Form1
 
             End If
         Next
+        ' SetPermissions writes these lists, so they are rebuilt from the boxes just refilled.
+        lstAllowPermissions_SelectedIndexChanged(sender, e)
+        lstDenyPermissions_SelectedIndexChanged(sender, e)
     End Sub
 
     ''' <summary>
@@ -326,12 +329,8 @@ Public Class Form1
 
         Dim selectedItem As Integer = lstAllowPermissions.Items.Count - 1
         If selectedItem <> -1 Then ' check to see if a user has clicked and the lisbox isn't null
-            For item As Integer = 0 To selectedItem
-                ' The loop bound is fixed when the loop starts, but RemoveAt shrinks the list.
-                ' Stopping once the index reaches the new count avoids reading past the end.
-                If item = lstAllowPermissions.Items.Count Then
-                    Exit For
-                End If
+            ' Walked from the last entry down, so a RemoveAt never moves an entry still to be looked at.
+            For item As Integer = selectedItem To 0 Step -1
                 If lstAllowPermissions.GetItemCheckState(item) = CheckState.Unchecked Then ' if the item isn't checked then remove it from the box.
                     lstAllowPermissions.Items.RemoveAt(item)
                     selectedItem -= 1
@@ -339,30 +338,18 @@ Public Class Form1
                 End If
 
             Next
-            ' After a RemoveAt, the next item moves into the index just handled and the loop steps
-            ' past it, so the last entry is checked again here.
-            If lstAllowPermissions.Items.Count > 0 Then
-                If lstAllowPermissions.GetItemCheckState(lstAllowPermissions.Items.Count - 1) = CheckState.Unchecked Then
-                    lstAllowPermissions.Items.RemoveAt(lstAllowPermissions.Items.Count - 1)
-                End If
-            End If
         End If
         selectedItem = 0
 
         selectedItem = lstDenyPermissions.Items.Count - 1
         If selectedItem <> -1 Then ' check to see if a user has clicked and the lisbox isn't null
-            For item As Integer = 0 To selectedItem
+            For item As Integer = selectedItem To 0 Step -1
                 If lstDenyPermissions.GetItemCheckState(item) = CheckState.Unchecked Then ' if the item isn't checked then remove it from the box.
                     lstDenyPermissions.Items.RemoveAt(item)
 
                 End If
 
             Next
-            If lstDenyPermissions.Items.Count > 0 Then
-                If lstDenyPermissions.GetItemCheckState(lstDenyPermissions.Items.Count - 1) = CheckState.Unchecked Then
-                    lstDenyPermissions.Items.RemoveAt(lstDenyPermissions.Items.Count - 1)
-                End If
-            End If
         End If
 
     End Sub
@@ -430,6 +417,10 @@ Public Class Form1
                         accessRule = New FileSystemAccessRule(user, FileSystemRights.ReadAttributes, AccessControlType.Allow)
                         fSecurity.AddAccessRule(accessRule)
                         IO.File.SetAccessControl(filename, fSecurity)
+                    Case "Read Permissions"
+                        accessRule = New FileSystemAccessRule(user, FileSystemRights.ReadPermissions, AccessControlType.Allow)
+                        fSecurity.AddAccessRule(accessRule)
+                        IO.File.SetAccessControl(filename, fSecurity)
                     Case "Read extended Attributes"
                         accessRule = New FileSystemAccessRule(user, FileSystemRights.ReadExtendedAttributes, AccessControlType.Allow)
                         fSecurity.AddAccessRule(accessRule)
@@ -486,6 +477,10 @@ Public Class Form1
                         IO.File.SetAccessControl(filename, fSecurity)
                     Case "Read Attributes"
                         accessRule = New FileSystemAccessRule(user, FileSystemRights.ReadAttributes, AccessControlType.Deny)
+                        fSecurity.AddAccessRule(accessRule)
+                        IO.File.SetAccessControl(filename, fSecurity)
+                    Case "Read Permissions"
+                        accessRule = New FileSystemAccessRule(user, FileSystemRights.ReadPermissions, AccessControlType.Deny)
                         fSecurity.AddAccessRule(accessRule)
                         IO.File.SetAccessControl(filename, fSecurity)
                     Case "Read extended Attributes"

@@ -72,16 +72,55 @@ Public Class Form1Tests
         CollectionAssert.IsEmpty(form.lstDenyPermissions.Items)
     End Sub
 
+    Private Sub Add(label As String, aclType As String)
+        form.cboPermissionList.SelectedItem = label
+        form.cboACLType.SelectedItem = aclType
+        form.BtnAdd.PerformClick()
+    End Sub
+
     <Test>
-    Public Sub SetPermissionsWritesTheAddedDenyRule()
+    Public Sub AddPermissionsPutsALabelCheckedInTheChosenBoxOnce()
         Browse()
         form.lstUsers.SelectedIndex = 0
-        form.cboPermissionList.SelectedItem = "Write"
-        form.cboACLType.SelectedItem = "Deny"
-        form.BtnAdd.PerformClick()
-        Assert.IsTrue(form.SetPermissions())
-        form.lstUsers.SelectedIndex = 1
+        Add("Full Control", "Allow")
+        Add("Full Control", "Allow")
+        Add("Change Permissions", Nothing)
+        Assert.AreEqual(9, form.lstAllowPermissions.Items.Count)
+        CollectionAssert.Contains(form.lstAllowPermissions.CheckedItems, "Full Control")
+        Add("Full Control", "Deny")
+        CollectionAssert.AreEqual({"Full Control"}, form.lstDenyPermissions.CheckedItems)
+    End Sub
+
+    <Test>
+    Public Sub RemovePermissionsTakesEveryUncheckedEntryFromBothBoxes()
+        Browse()
         form.lstUsers.SelectedIndex = 0
-        CollectionAssert.Contains(form.lstDenyPermissions.CheckedItems, "Write")
+        Add("Write", "Deny")
+        Add("Read", "Deny")
+        Add("Full Control", "Deny")
+        For item As Integer = 0 To 2
+            form.lstAllowPermissions.SetItemChecked(item, False)
+        Next
+        form.lstDenyPermissions.SetItemChecked(0, False)
+        form.lstDenyPermissions.SetItemChecked(1, False)
+        form.BtnRemovePermissions.PerformClick()
+        Assert.AreEqual(5, form.lstAllowPermissions.Items.Count)
+        Assert.AreEqual(5, form.lstAllowPermissions.CheckedItems.Count)
+        CollectionAssert.AreEqual({"Full Control"}, form.lstDenyPermissions.Items)
+    End Sub
+
+    <Test>
+    Public Sub SetPermissionsWritesTheLabelsOfTheSelectedAccountOnly()
+        Browse()
+        form.lstUsers.SelectedIndex = 0
+        Add("Full Control", "Allow")
+        form.lstUsers.SelectedIndex = 1
+        Add("Read Permissions", "Deny")
+        Add("Transverse Folder", "Deny")
+        Assert.IsTrue(form.SetPermissions())
+        form.lstUsers.SelectedIndex = 0
+        form.lstUsers.SelectedIndex = 1
+        CollectionAssert.AreEquivalent({"Read Permissions", "Transverse Folder"}, form.lstDenyPermissions.CheckedItems)
+        CollectionAssert.DoesNotContain(form.lstAllowPermissions.Items, "Full Control")
     End Sub
 End Class
