@@ -48,7 +48,9 @@ Public Class Form1
             Dim t As Type = Type.GetType("System.Security.Principal.NTAccount")
             ' The two True arguments take both explicit and inherited rules. Passing NTAccount
             ' returns identities as account names rather than SIDs, so they can be shown and
-            ' compared as text. An account with several rules is listed once per rule.
+            ' compared as text. An account with several rules is listed once per rule, and only the
+            ' accounts of the file just chosen are listed.
+            lstUsers.Items.Clear()
             For Each a As FileSystemAccessRule In fSecurity.GetAccessRules(True, True, t)
                 lstUsers.Items.Add(a.IdentityReference.Value.ToString)
             Next
@@ -364,10 +366,11 @@ Public Class Form1
     ''' <summary>
     ''' Writes one rule per label in AllowPermissions and then DenyPermissions for the selected
     ''' account. Rules are only added, never removed, so rights already on the file stay in place
-    ''' and unchecking a label takes nothing away. It always returns True; a failure comes out as an
-    ''' exception instead.
+    ''' and unchecking a label takes nothing away. It returns False, writing nothing, while no file
+    ''' has been chosen, and True otherwise; a failure comes out as an exception instead.
     ''' </summary>
     Public Function SetPermissions() As Boolean
+        If filename = "" Then Return False
 
         Dim fInfo As New FileInfo(filename)
         Dim fSecurity As New FileSecurity

@@ -26,7 +26,7 @@ Public Class Form1Tests
         AddHandler timer.Tick,
             Sub()
                 For Each dialog As Form In Application.OpenForms
-                    Dim fileName As Control = Find(dialog, Function(c) TypeOf c Is ComboBox AndAlso c.Text = form.OpenFileDialog1.FileName)
+                    Dim fileName As Control = Find(dialog, Function(c) TypeOf c Is ComboBox AndAlso c.Text = System.IO.Path.GetFileName(form.OpenFileDialog1.FileName))
                     If dialog IsNot form AndAlso fileName IsNot Nothing Then
                         timer.Stop()
                         fileName.Text = path
@@ -59,6 +59,8 @@ Public Class Form1Tests
 
     <Test>
     Public Sub BrowseListsTheAccountsOfTheFile()
+        Browse()
+        form.lstUsers.SelectedIndex = 0
         Browse()
         CollectionAssert.AreEqual({"CREATOR OWNER", "CREATOR GROUP"}, form.lstUsers.Items)
     End Sub
@@ -111,6 +113,7 @@ Public Class Form1Tests
 
     <Test>
     Public Sub SetPermissionsWritesTheLabelsOfTheSelectedAccountOnly()
+        Assert.IsFalse(form.SetPermissions())
         Browse()
         form.lstUsers.SelectedIndex = 0
         Add("Full Control", "Allow")
