@@ -48,9 +48,13 @@ Public Class Form1
             Dim t As Type = Type.GetType("System.Security.Principal.NTAccount")
             ' The two True arguments take both explicit and inherited rules. Passing NTAccount
             ' returns identities as account names rather than SIDs, so they can be shown and
-            ' compared as text. An account with several rules is listed once per rule, and only the
-            ' accounts of the file just chosen are listed.
+            ' compared as text. An account with several rules is listed once per rule. Only the file
+            ' just chosen is shown: no account of an earlier file, or its labels, stays to be set.
             lstUsers.Items.Clear()
+            lstAllowPermissions.Items.Clear()
+            lstDenyPermissions.Items.Clear()
+            AllowPermissions.Clear()
+            DenyPermissions.Clear()
             For Each a As FileSystemAccessRule In fSecurity.GetAccessRules(True, True, t)
                 lstUsers.Items.Add(a.IdentityReference.Value.ToString)
             Next

@@ -61,8 +61,12 @@ Public Class Form1Tests
     Public Sub BrowseListsTheAccountsOfTheFile()
         Browse()
         form.lstUsers.SelectedIndex = 0
+        Add("Full Control", "Deny")
         Browse()
         CollectionAssert.AreEqual({"CREATOR OWNER", "CREATOR GROUP"}, form.lstUsers.Items)
+        CollectionAssert.IsEmpty(form.lstAllowPermissions.Items)
+        form.SetPermissions()
+        FileAssert.DoesNotExist(path & ".acl")
     End Sub
 
     <Test>
