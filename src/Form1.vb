@@ -40,8 +40,7 @@ Public Class Form1
         If OpenFileDialog1.ShowDialog = System.Windows.Forms.DialogResult.OK Then
             filename = OpenFileDialog1.FileName
             Dim fInfo As New FileInfo(OpenFileDialog1.FileName)
-            Dim fSecurity As New FileSecurity()
-            fSecurity = fInfo.GetAccessControl
+            Dim fSecurity As FileSecurity = fInfo.GetAccessControl
 
             ' The name has no assembly part, which works because NTAccount is in mscorlib, one of
             ' the places Type.GetType searches.
@@ -67,8 +66,7 @@ Public Class Form1
         ' Kept for SetPermissions, which writes rules for this account name.
         user = lstUsers.SelectedItem.ToString
         Dim fInfo As New FileInfo(filename)
-        Dim fSecurity As New FileSecurity
-        fSecurity = fInfo.GetAccessControl
+        Dim fSecurity As FileSecurity = fInfo.GetAccessControl
         Dim t As Type = Type.GetType("System.Security.Principal.NTAccount")
         ' Both boxes are cleared first so they show only the rules of the account just selected.
         lstAllowPermissions.Items.Clear()
@@ -377,8 +375,7 @@ Public Class Form1
         If filename = "" Then Return False
 
         Dim fInfo As New FileInfo(filename)
-        Dim fSecurity As New FileSecurity
-        fSecurity = fInfo.GetAccessControl
+        Dim fSecurity As FileSecurity = fInfo.GetAccessControl
         Dim accessRule As FileSystemAccessRule
         Dim t As Type = Type.GetType("System.Security.Principal.NTAccount")
 
