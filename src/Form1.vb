@@ -55,7 +55,7 @@ Public Class Form1
             AllowPermissions.Clear()
             DenyPermissions.Clear()
             For Each a As FileSystemAccessRule In fSecurity.GetAccessRules(True, True, t)
-                lstUsers.Items.Add(a.IdentityReference.Value.ToString)
+                lstUsers.Items.Add(a.IdentityReference.Value)
             Next
         End If
 
@@ -77,7 +77,7 @@ Public Class Form1
         For Each a As FileSystemAccessRule In fSecurity.GetAccessRules(True, True, t)
             ' Matching is on the account name text, so it relies on the same NTAccount translation
             ' used when lstUsers was filled.
-            If a.IdentityReference.Value.ToString = lstUsers.SelectedItem.ToString Then
+            If a.IdentityReference.Value = lstUsers.SelectedItem.ToString Then
 
                 Dim accessType As String = "" ' allow or deny
                 ' AccessControlType has only Allow and Deny, so anything that is not Deny is
