@@ -331,23 +331,21 @@ Public Class Form1
     ''' </summary>
     Private Sub BtnRemovePermissions_Click(sender As Object, e As EventArgs) Handles BtnRemovePermissions.Click
 
-        Dim selectedItem As Integer = lstAllowPermissions.Items.Count - 1
-        If selectedItem <> -1 Then ' check to see if a user has clicked and the lisbox isn't null
+        Dim lastItem As Integer = lstAllowPermissions.Items.Count - 1
+        If lastItem <> -1 Then ' check that the list box isn't empty
             ' Walked from the last entry down, so a RemoveAt never moves an entry still to be looked at.
-            For item As Integer = selectedItem To 0 Step -1
+            For item As Integer = lastItem To 0 Step -1
                 If lstAllowPermissions.GetItemCheckState(item) = CheckState.Unchecked Then ' if the item isn't checked then remove it from the box.
                     lstAllowPermissions.Items.RemoveAt(item)
-                    selectedItem -= 1
 
                 End If
 
             Next
         End If
-        selectedItem = 0
 
-        selectedItem = lstDenyPermissions.Items.Count - 1
-        If selectedItem <> -1 Then ' check to see if a user has clicked and the lisbox isn't null
-            For item As Integer = selectedItem To 0 Step -1
+        lastItem = lstDenyPermissions.Items.Count - 1
+        If lastItem <> -1 Then ' check that the list box isn't empty
+            For item As Integer = lastItem To 0 Step -1
                 If lstDenyPermissions.GetItemCheckState(item) = CheckState.Unchecked Then ' if the item isn't checked then remove it from the box.
                     lstDenyPermissions.Items.RemoveAt(item)
 
